@@ -86,7 +86,7 @@ Public Class BraceEndOf
                         Selection.GotoLine(StartPoint.Line, False)
                         ' FindPattern leaves the brace selected, so ActivePoint below is the spot
                         ' right after the brace where the comment goes.
-                        Selection.FindPattern("}")
+                        Selection.FindPattern("}", 0, Nothing)
                     End If
 
                     Dim braceline As Integer = Selection.ActivePoint.Line

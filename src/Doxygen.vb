@@ -321,7 +321,7 @@ Public Class Doxygen
       dw.WriteLine("HTML_FILE_EXTENSION = ")
       dw.WriteLine("HTML_HEADER = ")
       ' The footer is taken from the add-in folder, not from the solution.
-      dw.WriteLine("HTML_FOOTER = """ & tmppath & "\footer.html""")
+      dw.WriteLine("HTML_FOOTER = """ & tmppath & "footer.html""")
       dw.WriteLine("HTML_STYLESHEET = ")
       dw.WriteLine("HTML_ALIGN_MEMBERS = YES")
       dw.WriteLine("BINARY_TOC = NO")
@@ -535,7 +535,7 @@ Public Class Doxygen
     End Try
     Try
       ' The compiled help file is expected in the same html folder as index.html.
-      If dd.generatewinhelp.Checked Then Process.Start(docPath & "Doc\html\index.chm")
+      If dd.generatewinhelp.Checked Then System.Diagnostics.Process.Start(docPath & "Doc\html\index.chm")
     Catch
     End Try
     Try
@@ -624,7 +624,7 @@ Public Class Doxygen
       dw.WriteLine("HTML_OUTPUT = ")
       dw.WriteLine("HTML_FILE_EXTENSION = ")
       dw.WriteLine("HTML_HEADER = ")
-      dw.WriteLine("HTML_FOOTER = """ & tmppath & "\footer.html""")
+      dw.WriteLine("HTML_FOOTER = """ & tmppath & "footer.html""")
       dw.WriteLine("HTML_STYLESHEET = ")
       dw.WriteLine("HTML_ALIGN_MEMBERS = YES")
       dw.WriteLine("BINARY_TOC = NO")
@@ -815,7 +815,7 @@ Public Class Doxygen
     Catch
     End Try
     Try
-      If dd.generatewinhelp.Checked Then Process.Start(docPath & "Doc\html\index.chm")
+      If dd.generatewinhelp.Checked Then System.Diagnostics.Process.Start(docPath & "Doc\html\index.chm")
     Catch
     End Try
     Try

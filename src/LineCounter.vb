@@ -118,7 +118,6 @@ Public Class LineCounter
                                     Else
                                         bInComment = True
                                     End If
-                                    commentedlines = (commentedlines + 1)
                                 End If
                                 If bInComment Then
                                     If s.IndexOf("*/") >= 0 Then bInComment = False

@@ -1,0 +1,188 @@
+' Stands in for Visual Studio's solution, projects, project items and code model (EnvDTE.Solution,
+' Project, ProjectItems, ProjectItem, CodeModel, CodeElements, CodeElement): read from a .sln file,
+' the files in each project's folder, and a plain scan of the project's C/C++ files.
+Imports System.IO
+Imports System.Text.RegularExpressions
+
+Public Class Solution
+    Public ReadOnly Projects As New List(Of Project)
+    Private ReadOnly file As String
+
+    Public Sub New(ByVal solutionFile As String)
+        file = Path.GetFullPath(solutionFile)
+        ' Project("{type}") = "Name", "dir\Name.vcproj", "{id}"
+        For Each m As Match In Regex.Matches(IO.File.ReadAllText(file), "^Project\(""[^""]*""\)\s*=\s*""([^""]*)""\s*,\s*""([^""]*)""", RegexOptions.Multiline)
+            Dim projectFile As String = Path.Combine(Path.GetDirectoryName(file), m.Groups(2).Value.Replace("\"c, Path.DirectorySeparatorChar))
+            Projects.Add(Make(Of Project)(m.Groups(1).Value, Path.GetFullPath(projectFile)))
+        Next
+    End Sub
+
+    Public ReadOnly Property FullName() As String
+        Get
+            Return file
+        End Get
+    End Property
+
+    Public ReadOnly Property Count() As Integer
+        Get
+            Return Projects.Count
+        End Get
+    End Property
+
+    Public Function GetEnumerator() As IEnumerator
+        Return Projects.GetEnumerator()
+    End Function
+End Class
+
+Public Class Project
+    Private ReadOnly projectName, file As String
+
+    Public Sub New(ByVal name As String, ByVal projectFile As String)
+        projectName = name
+        file = projectFile
+    End Sub
+
+    Public ReadOnly Property Name() As String
+        Get
+            Return projectName
+        End Get
+    End Property
+
+    Public ReadOnly Property FullName() As String
+        Get
+            Return file
+        End Get
+    End Property
+
+    ''' <summary>The files in the project's folder and below.</summary>
+    Public ReadOnly Property ProjectItems() As ProjectItems
+        Get
+            Return Make(Of ProjectItems)(Path.GetDirectoryName(file), Me)
+        End Get
+    End Property
+
+    Public ReadOnly Property CodeModel() As CodeModel
+        Get
+            Return Make(Of CodeModel)(Me)
+        End Get
+    End Property
+
+    ''' <summary>Whether the file lies in the project's folder or below.</summary>
+    Public Function Holds(ByVal fileName As String) As Boolean
+        Return Path.GetFullPath(fileName).StartsWith(Path.GetDirectoryName(file) & Path.DirectorySeparatorChar)
+    End Function
+End Class
+
+Public Class ProjectItems
+    Public ReadOnly Items As New List(Of ProjectItem)
+
+    Public Sub New(ByVal folder As String, ByVal project As Project)
+        For Each name As String In Directory.GetFileSystemEntries(folder)
+            Items.Add(Make(Of ProjectItem)(name, project))
+        Next
+    End Sub
+
+    Public Function GetEnumerator() As IEnumerator
+        Return Items.GetEnumerator()
+    End Function
+End Class
+
+''' <summary>A file, or a folder with its own items.</summary>
+Public Class ProjectItem
+    Private ReadOnly file As String
+    Private ReadOnly project As Project
+
+    Public Sub New(ByVal fileName As String, ByVal containing As Project)
+        file = fileName
+        project = containing
+    End Sub
+
+    Public ReadOnly Property FileNames(ByVal index As Short) As String
+        Get
+            Return file
+        End Get
+    End Property
+
+    Public ReadOnly Property ProjectItems() As ProjectItems
+        Get
+            If Directory.Exists(file) Then Return Make(Of ProjectItems)(file, project)
+            Return Nothing
+        End Get
+    End Property
+
+    Public ReadOnly Property ContainingProject() As Project
+        Get
+            Return project
+        End Get
+    End Property
+End Class
+
+Public Class CodeModel
+    Private ReadOnly project As Project
+
+    Public Sub New(ByVal owner As Project)
+        project = owner
+    End Sub
+
+    Public ReadOnly Property CodeElements() As CodeElements
+        Get
+            Return Make(Of CodeElements)(project)
+        End Get
+    End Property
+End Class
+
+''' <summary>The classes, structs, functions and #define macros found in the project's C/C++ files.</summary>
+Public Class CodeElements
+    Private Shared ReadOnly kinds As New Dictionary(Of EnvDTE.vsCMElement, Regex) From {
+        {EnvDTE.vsCMElement.vsCMElementMacro, New Regex("^\s*#\s*define\s+(\w+)")},
+        {EnvDTE.vsCMElement.vsCMElementClass, New Regex("^\s*class\s+(\w+)[^;]*$")},
+        {EnvDTE.vsCMElement.vsCMElementStruct, New Regex("^\s*(?:typedef\s+)?struct\s+(\w+)[^;]*$")},
+        {EnvDTE.vsCMElement.vsCMElementFunction, New Regex("^[A-Za-z_][\w<>,\*& ]*[\s\*&](\w+)\s*\(")}}
+    Private ReadOnly elements As New List(Of CodeElement)
+
+    Public Sub New(ByVal project As Project)
+        Scan(project.ProjectItems)
+    End Sub
+
+    Private Sub Scan(ByVal items As ProjectItems)
+        For Each item As ProjectItem In items.Items
+            Dim file As String = item.FileNames(0)
+            If item.ProjectItems IsNot Nothing Then
+                Scan(item.ProjectItems)
+            ElseIf Regex.IsMatch(file, "\.(c|cc|cpp|cxx|h|hh|hpp|hxx|inl)$", RegexOptions.IgnoreCase) Then
+                For Each line As String In IO.File.ReadAllLines(file)
+                    For Each kind As KeyValuePair(Of EnvDTE.vsCMElement, Regex) In kinds
+                        Dim m As Match = kind.Value.Match(line)
+                        If m.Success Then elements.Add(Make(Of CodeElement)(m.Groups(1).Value, kind.Key))
+                    Next
+                Next
+            End If
+        Next
+    End Sub
+
+    Public Function GetEnumerator() As IEnumerator
+        Return elements.GetEnumerator()
+    End Function
+End Class
+
+Public Class CodeElement
+    Private ReadOnly elementName As String
+    Private ReadOnly elementKind As EnvDTE.vsCMElement
+
+    Public Sub New(ByVal name As String, ByVal kind As EnvDTE.vsCMElement)
+        elementName = name
+        elementKind = kind
+    End Sub
+
+    Public ReadOnly Property Name() As String
+        Get
+            Return elementName
+        End Get
+    End Property
+
+    Public ReadOnly Property Kind() As EnvDTE.vsCMElement
+        Get
+            Return elementKind
+        End Get
+    End Property
+End Class
