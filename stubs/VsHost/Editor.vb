@@ -5,35 +5,29 @@ Imports System.IO
 Public Class Document
     Public ReadOnly Lines As List(Of String)
     Public ReadOnly Property Selection As TextSelection
-    Private ReadOnly file As String
+    Public ReadOnly Property FullName As String
     Private ReadOnly project As Project
     Private ReadOnly eol As String
 
     Public Sub New(ByVal fileName As String, ByVal owner As Project)
-        file = IO.Path.GetFullPath(fileName)
+        FullName = IO.Path.GetFullPath(fileName)
         project = owner
-        Dim text As String = IO.File.ReadAllText(file)
+        Dim text As String = File.ReadAllText(FullName)
         eol = If(text.Contains(vbCrLf), vbCrLf, vbLf)
         Lines = New List(Of String)(text.Split({eol}, StringSplitOptions.None))
         Selection = Make(Of TextSelection)(Me)
     End Sub
 
-    Public ReadOnly Property FullName() As String
-        Get
-            Return file
-        End Get
-    End Property
-
     ''' <summary>The document's folder, ending with a separator.</summary>
     Public ReadOnly Property Path() As String
         Get
-            Return IO.Path.GetDirectoryName(file) & IO.Path.DirectorySeparatorChar
+            Return IO.Path.GetDirectoryName(FullName) & IO.Path.DirectorySeparatorChar
         End Get
     End Property
 
     Public ReadOnly Property Language() As String
         Get
-            Select Case IO.Path.GetExtension(file).ToLower()
+            Select Case IO.Path.GetExtension(FullName).ToLower()
                 Case ".c", ".cc", ".cpp", ".cxx", ".h", ".hh", ".hpp", ".hxx", ".inl"
                     Return "C/C++"
                 Case ".cs"
@@ -45,12 +39,12 @@ Public Class Document
 
     Public ReadOnly Property ProjectItem() As ProjectItem
         Get
-            Return Make(Of ProjectItem)(file, project)
+            Return Make(Of ProjectItem)(FullName, project)
         End Get
     End Property
 
     Public Sub Save()
-        IO.File.WriteAllText(file, String.Join(eol, Lines))
+        File.WriteAllText(FullName, String.Join(eol, Lines))
     End Sub
 End Class
 

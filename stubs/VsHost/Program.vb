@@ -13,7 +13,7 @@ Module Program
             press = words(at + 1)
             words.RemoveRange(at, 2)
         End If
-        If words.Count < 2 OrElse words.Count > 4 Then
+        If words.Count < 2 OrElse words.Count > 4 OrElse (words(1) = "Enter" AndAlso words.Count <> 4) Then
             Console.Error.WriteLine("usage: VsHost <solution.sln> <command> [<file> <line> | <project>] [--press <button>]")
             Return 2
         End If

@@ -60,21 +60,15 @@ Public Class Documents
 End Class
 
 Public Class Window
-    Private ReadOnly content As Object
+    Public ReadOnly Property [Object] As Object
 
     Public Sub New(ByVal shown As Object)
-        content = shown
+        [Object] = shown
     End Sub
 
     Public ReadOnly Property Document() As Document
         Get
-            Return TryCast(content, Document)
-        End Get
-    End Property
-
-    Public ReadOnly Property [Object]() As Object
-        Get
-            Return content
+            Return TryCast([Object], Document)
         End Get
     End Property
 End Class
@@ -105,17 +99,11 @@ Public Class UIHierarchy
 End Class
 
 Public Class UIHierarchyItem
-    Private ReadOnly item As Object
+    Public ReadOnly Property [Object] As Object
 
     Public Sub New(ByVal shown As Object)
-        item = shown
+        [Object] = shown
     End Sub
-
-    Public ReadOnly Property [Object]() As Object
-        Get
-            Return item
-        End Get
-    End Property
 End Class
 
 Public Class ItemOperations

@@ -6,22 +6,16 @@ Imports System.Text.RegularExpressions
 
 Public Class Solution
     Public ReadOnly Projects As New List(Of Project)
-    Private ReadOnly file As String
+    Public ReadOnly Property FullName As String
 
     Public Sub New(ByVal solutionFile As String)
-        file = Path.GetFullPath(solutionFile)
+        FullName = Path.GetFullPath(solutionFile)
         ' Project("{type}") = "Name", "dir\Name.vcproj", "{id}"
-        For Each m As Match In Regex.Matches(IO.File.ReadAllText(file), "^Project\(""[^""]*""\)\s*=\s*""([^""]*)""\s*,\s*""([^""]*)""", RegexOptions.Multiline)
-            Dim projectFile As String = Path.Combine(Path.GetDirectoryName(file), m.Groups(2).Value.Replace("\"c, Path.DirectorySeparatorChar))
+        For Each m As Match In Regex.Matches(File.ReadAllText(FullName), "^Project\(""[^""]*""\)\s*=\s*""([^""]*)""\s*,\s*""([^""]*)""", RegexOptions.Multiline)
+            Dim projectFile As String = Path.Combine(Path.GetDirectoryName(FullName), m.Groups(2).Value.Replace("\"c, Path.DirectorySeparatorChar))
             Projects.Add(Make(Of Project)(m.Groups(1).Value, Path.GetFullPath(projectFile)))
         Next
     End Sub
-
-    Public ReadOnly Property FullName() As String
-        Get
-            Return file
-        End Get
-    End Property
 
     Public ReadOnly Property Count() As Integer
         Get
@@ -35,29 +29,18 @@ Public Class Solution
 End Class
 
 Public Class Project
-    Private ReadOnly projectName, file As String
+    Public ReadOnly Property Name As String
+    Public ReadOnly Property FullName As String
 
-    Public Sub New(ByVal name As String, ByVal projectFile As String)
-        projectName = name
-        file = projectFile
+    Public Sub New(ByVal projectName As String, ByVal projectFile As String)
+        Name = projectName
+        FullName = projectFile
     End Sub
-
-    Public ReadOnly Property Name() As String
-        Get
-            Return projectName
-        End Get
-    End Property
-
-    Public ReadOnly Property FullName() As String
-        Get
-            Return file
-        End Get
-    End Property
 
     ''' <summary>The files in the project's folder and below.</summary>
     Public ReadOnly Property ProjectItems() As ProjectItems
         Get
-            Return Make(Of ProjectItems)(Path.GetDirectoryName(file), Me)
+            Return Make(Of ProjectItems)(Path.GetDirectoryName(FullName), Me)
         End Get
     End Property
 
@@ -69,7 +52,7 @@ Public Class Project
 
     ''' <summary>Whether the file lies in the project's folder or below.</summary>
     Public Function Holds(ByVal fileName As String) As Boolean
-        Return Path.GetFullPath(fileName).StartsWith(Path.GetDirectoryName(file) & Path.DirectorySeparatorChar)
+        Return Path.GetFullPath(fileName).StartsWith(Path.GetDirectoryName(FullName) & Path.DirectorySeparatorChar)
     End Function
 End Class
 
@@ -89,12 +72,12 @@ End Class
 
 ''' <summary>A file, or a folder with its own items.</summary>
 Public Class ProjectItem
+    Public ReadOnly Property ContainingProject As Project
     Private ReadOnly file As String
-    Private ReadOnly project As Project
 
-    Public Sub New(ByVal fileName As String, ByVal containing As Project)
+    Public Sub New(ByVal fileName As String, ByVal project As Project)
         file = fileName
-        project = containing
+        ContainingProject = project
     End Sub
 
     Public ReadOnly Property FileNames(ByVal index As Short) As String
@@ -105,14 +88,8 @@ Public Class ProjectItem
 
     Public ReadOnly Property ProjectItems() As ProjectItems
         Get
-            If Directory.Exists(file) Then Return Make(Of ProjectItems)(file, project)
+            If Directory.Exists(file) Then Return Make(Of ProjectItems)(file, ContainingProject)
             Return Nothing
-        End Get
-    End Property
-
-    Public ReadOnly Property ContainingProject() As Project
-        Get
-            Return project
         End Get
     End Property
 End Class
@@ -146,11 +123,11 @@ Public Class CodeElements
 
     Private Sub Scan(ByVal items As ProjectItems)
         For Each item As ProjectItem In items.Items
-            Dim file As String = item.FileNames(0)
+            Dim name As String = item.FileNames(0)
             If item.ProjectItems IsNot Nothing Then
                 Scan(item.ProjectItems)
-            ElseIf Regex.IsMatch(file, "\.(c|cc|cpp|cxx|h|hh|hpp|hxx|inl)$", RegexOptions.IgnoreCase) Then
-                For Each line As String In IO.File.ReadAllLines(file)
+            ElseIf Regex.IsMatch(name, "\.(c|cc|cpp|cxx|h|hh|hpp|hxx|inl)$", RegexOptions.IgnoreCase) Then
+                For Each line As String In File.ReadAllLines(name)
                     For Each kind As KeyValuePair(Of EnvDTE.vsCMElement, Regex) In kinds
                         Dim m As Match = kind.Value.Match(line)
                         If m.Success Then elements.Add(Make(Of CodeElement)(m.Groups(1).Value, kind.Key))
@@ -166,23 +143,11 @@ Public Class CodeElements
 End Class
 
 Public Class CodeElement
-    Private ReadOnly elementName As String
-    Private ReadOnly elementKind As EnvDTE.vsCMElement
+    Public ReadOnly Property Name As String
+    Public ReadOnly Property Kind As EnvDTE.vsCMElement
 
-    Public Sub New(ByVal name As String, ByVal kind As EnvDTE.vsCMElement)
-        elementName = name
-        elementKind = kind
+    Public Sub New(ByVal elementName As String, ByVal elementKind As EnvDTE.vsCMElement)
+        Name = elementName
+        Kind = elementKind
     End Sub
-
-    Public ReadOnly Property Name() As String
-        Get
-            Return elementName
-        End Get
-    End Property
-
-    Public ReadOnly Property Kind() As EnvDTE.vsCMElement
-        Get
-            Return elementKind
-        End Get
-    End Property
 End Class
