@@ -67,7 +67,7 @@ Public Class BraceEndOf
 
             Selection.GotoLine(StartPoint.Line, True)
 
-            If Selection.Text.IndexOf("}") > 0 Then
+            If Selection.Text.IndexOf("}") >= 0 Then
                 Selection.Collapse()
 
 
@@ -104,6 +104,7 @@ Public Class BraceEndOf
                     ' Falls back to 8 when the value is absent.
                     Dim MaxLines As Integer = CType( _
                         SettingsKey.GetValue("BraceEndOfLines", 8), Integer)
+                    SettingsKey.Close()
 
 
                     ' Blocks spanning fewer than three lines get no comment; opening on 10 and
@@ -120,6 +121,7 @@ Public Class BraceEndOf
 
                     Selection.SelectLine()
                     tmp = Selection.Text.Trim + tmp
+                    If tmp.LastIndexOf("{") >= 0 Then tmp = tmp.Substring(0, tmp.LastIndexOf("{"))
 
                     Dim closing As Integer = tmp.IndexOf("}")
                     If tmp.IndexOf("}") >= 0 Then
@@ -128,23 +130,23 @@ Public Class BraceEndOf
                         Exit Sub
                     End If
 
-                    index = tmp.IndexOf("if")
+                    index = KeywordIndex(tmp, "if")
                     If index < 0 Then
-                        index = tmp.IndexOf("while")
+                        index = KeywordIndex(tmp, "while")
                         If index < 0 Then
-                            index = tmp.IndexOf("for")
+                            index = KeywordIndex(tmp, "for")
                             If index < 0 Then
-                                index = tmp.IndexOf("switch")
+                                index = KeywordIndex(tmp, "switch")
                                 If index < 0 Then
                                     ' "case" is tried only on the opening brace line.
-                                    index = tmp.IndexOf("case")
+                                    index = KeywordIndex(tmp, "case")
                                 End If
                             End If
                         End If
                     End If
 
                     ' if/else if
-                    If index > closing Then index = -1
+                    If closing >= 0 And index > closing Then index = -1
 
                     While index < 0 And Selection.TopPoint.Line > 1
                         Selection.LineUp(False)
@@ -155,19 +157,19 @@ Public Class BraceEndOf
                         If tmp.LastIndexOf("{") >= 0 Then tmp = tmp.Substring(0, tmp.LastIndexOf("{"))
                         ' A closing brace or "else" above means the walk passed the start of the
                         ' statement, so nothing is inserted.
-                        If tmp.IndexOf("}") >= 0 Or tmp.IndexOf("else") >= 0 Then
+                        If tmp.IndexOf("}") >= 0 Or KeywordIndex(tmp, "else") >= 0 Then
                             Debug.WriteLine("closing bracket found instead of if, while, for or switch")
                             Selection.MoveToLineAndOffset(activeline, activecol)
                             Exit Sub
                         End If
 
-                        index = tmp.IndexOf("if")
+                        index = KeywordIndex(tmp, "if")
                         If index < 0 Then
-                            index = tmp.IndexOf("while")
+                            index = KeywordIndex(tmp, "while")
                             If index < 0 Then
-                                index = tmp.IndexOf("for")
+                                index = KeywordIndex(tmp, "for")
                                 If index < 0 Then
-                                    index = tmp.IndexOf("switch")
+                                    index = KeywordIndex(tmp, "switch")
                                 End If
                             End If
                         End If
@@ -203,5 +205,10 @@ Public Class BraceEndOf
         End If
     End Sub
 
-
+    ' Where the keyword stands as a whole word, or -1, so "if" in "diff" is not taken.
+    Private Function KeywordIndex(ByVal text As String, ByVal keyword As String) As Integer
+        Dim found As System.Text.RegularExpressions.Match = System.Text.RegularExpressions.Regex.Match(text, "\b" & keyword & "\b")
+        If found.Success Then Return found.Index
+        Return -1
+    End Function
 End Class

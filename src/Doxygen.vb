@@ -87,12 +87,15 @@ Public Class Doxygen
         ' This extends the selection line by line until a closing parenthesis appears, so a
         ' parameter list spread over several lines is read in full. The undo context is not
         ' opened yet, which lets the Exit Sub below leave without closing it.
+        Dim lastlength As Integer
         While (txt.IndexOf(")") < 0)
+          lastlength = sel.Text.Length
           sel.LineDown(True, 1)
           txt = sel.Text.Trim()
-          ' When extending no longer leaves the active end after the anchor, no closing
-          ' parenthesis was found and the search stops with a message.
-          If Not sel.IsActiveEndGreater Then
+          ' When extending no longer leaves the active end after the anchor, or adds nothing at
+          ' the end of the document, no closing parenthesis was found and the search stops with a
+          ' message.
+          If Not sel.IsActiveEndGreater Or sel.Text.Length = lastlength Then
             MsgBox("no class, method or function prototype found!")
             Exit Sub
           End If
@@ -191,9 +194,9 @@ Public Class Doxygen
   End Sub
 
   ''' <summary>
-  ''' The folders are searched in this order: the active document's folder, the solution folder,
-  ''' and the add-in's SatelliteDLLPath folder from the registry. Only the first line of the file
-  ''' is returned, and an empty string is returned if the file is found nowhere.
+  ''' The folders are searched in this order: the active document's folder, the solution folder
+  ''' (once saved), and the add-in's SatelliteDLLPath folder from the registry. Only the first
+  ''' line of the file is returned, and an empty string is returned if the file is found nowhere.
   ''' </summary>
   Public Function loadstring(ByVal filename As String) As String
     dim sw as StreamReader
@@ -201,7 +204,7 @@ Public Class Doxygen
     Dim ln as String = ""
     if (File.Exists(applicationObject.ActiveDocument.Path+"\"+filename)) then
        filn = applicationObject.ActiveDocument.Path + "\" + filename
-    elseif (File.Exists(Path.GetDirectoryName(CType(applicationObject.Solution,EnvDTE._Solution).FullName)+"\"+filename)) then
+    elseif (CType(applicationObject.Solution,EnvDTE._Solution).FullName <> "" AndAlso File.Exists(Path.GetDirectoryName(CType(applicationObject.Solution,EnvDTE._Solution).FullName)+"\"+filename)) then
        filn = Path.GetDirectoryName(CType(applicationObject.Solution,EnvDTE._Solution).FullName)+"\"+filename
     elseif (File.Exists(Registry.LocalMachine.OpenSubKey(applicationObject.RegistryRoot + "\AddIns\Mibera.Tools",false).GetValue("SatelliteDLLPath", " ") + "\" + filename)) then
         filn = Registry.LocalMachine.OpenSubKey(applicationObject.RegistryRoot + "\AddIns\Mibera.Tools",false).GetValue("SatelliteDLLPath", " ") + "\" + filename
@@ -224,7 +227,7 @@ Public Class Doxygen
     dim filn as string
     if (File.Exists(applicationObject.ActiveDocument.Path+"\"+filename)) then
        filn = applicationObject.ActiveDocument.Path + "\" + filename
-    elseif (File.Exists(Path.GetDirectoryName(CType(applicationObject.Solution,EnvDTE._Solution).FullName)+"\"+filename)) then
+    elseif (CType(applicationObject.Solution,EnvDTE._Solution).FullName <> "" AndAlso File.Exists(Path.GetDirectoryName(CType(applicationObject.Solution,EnvDTE._Solution).FullName)+"\"+filename)) then
        filn = Path.GetDirectoryName(CType(applicationObject.Solution,EnvDTE._Solution).FullName)+"\"+filename
     elseif (File.Exists(Registry.LocalMachine.OpenSubKey(applicationObject.RegistryRoot + "\AddIns\Mibera.Tools",false).GetValue("SatelliteDLLPath", " ") + "\" + filename)) then
         filn = Registry.LocalMachine.OpenSubKey(applicationObject.RegistryRoot + "\AddIns\Mibera.Tools",false).GetValue("SatelliteDLLPath", " ") + "\" + filename
@@ -233,28 +236,30 @@ Public Class Doxygen
        Exit Sub
     end if
     sw = File.OpenText(filn)
+    ' Disposing closes the file also when a tag's value can't be had.
+    Using sw
     Dim ln As String = sw.ReadLine()
 
-    While ln IsNot Nothing
-       ' Lines starting with "#" are template comments and are never inserted.
-       If (Not ln.StartsWith("#")) Then
-        NewLine(sel, indent)
-        sel.Insert(ln)
-        ' Both the backslash and the at-sign command forms are recognised. The value is appended
-        ' to the same line, after the tag text.
-        if (ln.IndexOf("\ingroup") >= 0 Or ln.IndexOf("@ingroup") >= 0) then
-          sel.Insert(applicationObject.ActiveDocument.ProjectItem.ContainingProject.Name)
-        end if
-        if (ln.IndexOf("\date") >= 0 Or ln.IndexOf("@date") >= 0) then
-          sel.Insert(DateString)
-        end if
-        if (ln.IndexOf("\author") >= 0 Or ln.IndexOf("@author") >= 0) then
-          sel.Insert(System.Environment.UserName)
-        end if
-       End If
-       ln = sw.ReadLine
-    End While
-    sw.Close()
+      While ln IsNot Nothing
+         ' Lines starting with "#" are template comments and are never inserted.
+         If (Not ln.StartsWith("#")) Then
+          NewLine(sel, indent)
+          sel.Insert(ln)
+          ' Both the backslash and the at-sign command forms are recognised. The value is appended
+          ' to the same line, after the tag text.
+          if (ln.IndexOf("\ingroup") >= 0 Or ln.IndexOf("@ingroup") >= 0) then
+            sel.Insert(applicationObject.ActiveDocument.ProjectItem.ContainingProject.Name)
+          end if
+          if (ln.IndexOf("\date") >= 0 Or ln.IndexOf("@date") >= 0) then
+            sel.Insert(DateString)
+          end if
+          if (ln.IndexOf("\author") >= 0 Or ln.IndexOf("@author") >= 0) then
+            sel.Insert(System.Environment.UserName)
+          end if
+         End If
+         ln = sw.ReadLine
+      End While
+    End Using
   End Sub
 
   ''' <summary>
@@ -267,6 +272,8 @@ Public Class Doxygen
     Dim sw As StreamReader
     Dim dw As StreamWriter
 
+    ' With no saved solution there is no folder to document.
+    If CType(applicationObject.Solution, EnvDTE._Solution).FullName = "" Then Exit Sub
     ' The docPath folder holds both configuration files, and after the ChDir below it is also
     ' the working directory for the doxygen.exe run.
     docPath = Path.GetDirectoryName(CType(applicationObject.Solution, EnvDTE._Solution).FullName) + "\"
@@ -321,7 +328,7 @@ Public Class Doxygen
       dw.WriteLine("HTML_FILE_EXTENSION = ")
       dw.WriteLine("HTML_HEADER = ")
       ' The footer is taken from the add-in folder, not from the solution.
-      dw.WriteLine("HTML_FOOTER = """ & tmppath & "footer.html""")
+      dw.WriteLine("HTML_FOOTER = """ & tmppath & "/footer.html""")
       dw.WriteLine("HTML_STYLESHEET = ")
       dw.WriteLine("HTML_ALIGN_MEMBERS = YES")
       dw.WriteLine("BINARY_TOC = NO")
@@ -526,7 +533,7 @@ Public Class Doxygen
     Try
       ' Passing True for wait blocks until doxygen.exe exits, so the output pages exist before
       ' they are opened below.
-      Shell("""" & tmppath & "doxygen.exe"" Doxyfile", AppWinStyle.NormalFocus, True)
+      Shell("""" & tmppath & "\doxygen.exe"" Doxyfile", AppWinStyle.NormalFocus, True)
     Catch
     End Try
     Try
@@ -624,7 +631,7 @@ Public Class Doxygen
       dw.WriteLine("HTML_OUTPUT = ")
       dw.WriteLine("HTML_FILE_EXTENSION = ")
       dw.WriteLine("HTML_HEADER = ")
-      dw.WriteLine("HTML_FOOTER = """ & tmppath & "footer.html""")
+      dw.WriteLine("HTML_FOOTER = """ & tmppath & "/footer.html""")
       dw.WriteLine("HTML_STYLESHEET = ")
       dw.WriteLine("HTML_ALIGN_MEMBERS = YES")
       dw.WriteLine("BINARY_TOC = NO")
@@ -807,7 +814,7 @@ Public Class Doxygen
     ChDrive(docPath.Substring(0, 1))
     ChDir(docPath)
     Try
-      Shell("""" & tmppath & "doxygen.exe"" Doxyfile", AppWinStyle.NormalFocus, True)
+      Shell("""" & tmppath & "\doxygen.exe"" Doxyfile", AppWinStyle.NormalFocus, True)
     Catch
     End Try
     Try

@@ -83,6 +83,7 @@ Public Class LineCounter
                         Dim fl As FileList = New FileList()
                         fl.Build(proj.ProjectItems)
                         For Each s In fl.list
+                            If Not IsCode(s) Then Continue For
                             codelines = 0
                             commentedlines = 0
                             blanklines = 0
@@ -94,7 +95,7 @@ Public Class LineCounter
                             Try
                                 sr = IO.File.OpenText(s)
                             Catch
-                                Exit For ' in some cases, involving things like templates, the file might not exist.
+                                Continue For ' in some cases, involving things like templates, the file might not exist.
                             End Try
                             applicationObject.StatusBar.Text = "building stats for " & s
                             nFileCount = (nFileCount + 1)

@@ -10,9 +10,10 @@ Public Class UserType
 
     Public Sub delete()
         Dim outfile As StreamWriter
-        ' The keyword file sits beside the solution file.
-        Dim filename As String = Path.GetDirectoryName(applicationObject.Solution.FullName) + "\usertype.dat"
+        Dim filename As String
         Try
+            ' The keyword file sits beside the solution file.
+            filename = Path.GetDirectoryName(applicationObject.Solution.FullName) + "\usertype.dat"
             File.Delete(filename)
         Catch
         End Try
@@ -44,7 +45,11 @@ Public Class UserType
                     ' Each project and each element has its own Try, so one that throws is skipped
                     ' and collection continues with the rest.
                     Try
-                        For Each class1 As CodeElement In proj.CodeModel.CodeElements
+                        ' Namespaces hand their members on to this queue, so the names declared in them
+                        ' count too.
+                        Dim elements As New Queue(Of CodeElement)(proj.CodeModel.CodeElements.Cast(Of CodeElement)())
+                        While elements.Count > 0
+                            Dim class1 As CodeElement = elements.Dequeue()
                             Try
                                 If class1.Kind = vsCMElement.vsCMElementClass Then
                                     outfile.WriteLine(class1.Name)
@@ -54,10 +59,14 @@ Public Class UserType
                                     outfile.WriteLine(class1.Name)
                                 ElseIf class1.Kind = vsCMElement.vsCMElementMacro Then
                                     outfile.WriteLine(class1.Name)
+                                ElseIf class1.Kind = vsCMElement.vsCMElementNamespace Then
+                                    For Each member As CodeElement In class1.Children
+                                        elements.Enqueue(member)
+                                    Next
                                 End If
                             Catch
                             End Try
-                        Next
+                        End While
                     Catch
                     End Try
                 Next

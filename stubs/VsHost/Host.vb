@@ -3,6 +3,7 @@
 ' project, and runs a command through the add-in's QueryStatus and Exec.
 Imports System.IO
 Imports Microsoft.Win32
+Imports System.Windows.Forms
 
 Public Class Host
     Public Const ProgId As String = "Mibera.Tools"
@@ -17,15 +18,15 @@ Public Class Host
     End Sub
 
     ''' <summary>
-    ''' The add-in's folder as its SatelliteDLLPath, with a trailing /, and doxygen.exe there as a
-    ''' link to the system's doxygen.
+    ''' The add-in's folder as its SatelliteDLLPath, and doxygen.exe there as a link to the
+    ''' system's doxygen.
     ''' </summary>
     Private Sub Register()
-        Dim folder As String = Path.GetDirectoryName(GetType(Mibera.Connect).Assembly.Location) & "/"
+        Dim folder As String = Path.GetDirectoryName(GetType(Mibera.Connect).Assembly.Location)
         Using key As RegistryKey = Registry.LocalMachine.CreateSubKey(Dte.RegistryRoot & "\AddIns\" & ProgId)
             key.SetValue("SatelliteDLLPath", folder)
         End Using
-        If Not File.Exists(folder & "doxygen.exe") Then System.Diagnostics.Process.Start("ln", "-sf /usr/bin/doxygen """ & folder & "doxygen.exe""").WaitForExit()
+        If Not File.Exists(folder & "/doxygen.exe") Then System.Diagnostics.Process.Start("ln", "-sf /usr/bin/doxygen """ & folder & "/doxygen.exe""").WaitForExit()
     End Sub
 
     ''' <summary>Opens the file with the caret at the end of the line.</summary>
@@ -39,6 +40,30 @@ Public Class Host
         Dim project As Project = Dte.Solution.Projects.Find(Function(p) p.Name = name)
         If project IsNot Nothing Then Dte.SolutionExplorer.Selected.Add(Make(Of UIHierarchyItem)(project))
     End Sub
+
+    ''' <summary>From now on clicks the button of that text on each dialog that this thread shows.</summary>
+    Public Sub Press(ByVal text As String)
+        Dim answer As New Timer With {.Interval = 300, .Enabled = True}
+        AddHandler answer.Tick, Sub()
+                                    For Each dialog As Form In Application.OpenForms
+                                        Dim button As Button = FindButtons(dialog).Find(Function(b) b.Text = text)
+                                        If button IsNot Nothing Then
+                                            Console.WriteLine("pressed " & text & " in " & dialog.Text)
+                                            button.PerformClick()
+                                            Exit Sub
+                                        End If
+                                    Next
+                                End Sub
+    End Sub
+
+    Private Function FindButtons(ByVal parent As Control) As List(Of Button)
+        Dim found As New List(Of Button)
+        For Each child As Control In parent.Controls
+            If TypeOf child Is Button Then found.Add(CType(child, Button))
+            found.AddRange(FindButtons(child))
+        Next
+        Return found
+    End Function
 
     ''' <summary>
     ''' Runs an add-in command by its short name, or Enter: a new line at the caret. Returns False

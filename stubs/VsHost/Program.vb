@@ -1,8 +1,6 @@
 ' The start of the Visual Studio stand-in:
 ' VsHost <solution.sln> <command> [<file> <line> | <project>] [--press <button>]
 ' --press clicks the button of that text on each dialog that the command opens.
-Imports System.Windows.Forms
-
 Module Program
     <STAThread()> _
     Function Main(ByVal args As String()) As Integer
@@ -23,31 +21,12 @@ Module Program
         If words.Count = 4 Then host.Open(words(2), CInt(words(3)))
         If words.Count = 3 Then host.SelectProject(words(2))
 
-        Dim answer As New Timer With {.Interval = 300, .Enabled = True}
-        AddHandler answer.Tick, Sub()
-                                    For Each dialog As Form In Application.OpenForms
-                                        Dim button As Button = FindButtons(dialog).Find(Function(b) b.Text = press)
-                                        If button IsNot Nothing Then
-                                            Console.WriteLine("pressed " & press & " in " & dialog.Text)
-                                            button.PerformClick()
-                                            Exit Sub
-                                        End If
-                                    Next
-                                End Sub
+        If press IsNot Nothing Then host.Press(press)
         If Not host.Run(words(1)) Then
             Console.Error.WriteLine("unknown command: " & words(1))
             Return 1
         End If
         Console.WriteLine("ran " & words(1))
         Return 0
-    End Function
-
-    Private Function FindButtons(ByVal parent As Control) As List(Of Button)
-        Dim found As New List(Of Button)
-        For Each child As Control In parent.Controls
-            If TypeOf child Is Button Then found.Add(CType(child, Button))
-            found.AddRange(FindButtons(child))
-        Next
-        Return found
     End Function
 End Module

@@ -8,7 +8,10 @@ Public Class Solution
     Public ReadOnly Projects As New List(Of Project)
     Public ReadOnly Property FullName As String
 
+    ''' <summary>An empty name stands for no saved solution: no file and no projects.</summary>
     Public Sub New(ByVal solutionFile As String)
+        FullName = ""
+        If solutionFile = "" Then Return
         FullName = Path.GetFullPath(solutionFile)
         ' Project("{type}") = "Name", "dir\Name.vcproj", "{id}"
         For Each m As Match In Regex.Matches(File.ReadAllText(FullName), "^Project\(""[^""]*""\)\s*=\s*""([^""]*)""\s*,\s*""([^""]*)""", RegexOptions.Multiline)
@@ -108,17 +111,24 @@ Public Class CodeModel
     End Property
 End Class
 
-''' <summary>The classes, structs, functions and #define macros found in the project's C/C++ files.</summary>
+''' <summary>
+''' The namespaces, classes, structs, functions and #define macros found in the project's C/C++
+''' files, or a namespace's members.
+''' </summary>
 Public Class CodeElements
     Private Shared ReadOnly kinds As New Dictionary(Of EnvDTE.vsCMElement, Regex) From {
+        {EnvDTE.vsCMElement.vsCMElementNamespace, New Regex("^\s*namespace\s+(\w+)")},
         {EnvDTE.vsCMElement.vsCMElementMacro, New Regex("^\s*#\s*define\s+(\w+)")},
         {EnvDTE.vsCMElement.vsCMElementClass, New Regex("^\s*class\s+(\w+)[^;]*$")},
         {EnvDTE.vsCMElement.vsCMElementStruct, New Regex("^\s*(?:typedef\s+)?struct\s+(\w+)[^;]*$")},
         {EnvDTE.vsCMElement.vsCMElementFunction, New Regex("^[A-Za-z_][\w<>,\*& ]*[\s\*&](\w+)\s*\(")}}
-    Private ReadOnly elements As New List(Of CodeElement)
+    Friend ReadOnly elements As New List(Of CodeElement)
 
     Public Sub New(ByVal project As Project)
         Scan(project.ProjectItems)
+    End Sub
+
+    Public Sub New()
     End Sub
 
     Private Sub Scan(ByVal items As ProjectItems)
@@ -127,11 +137,21 @@ Public Class CodeElements
             If item.ProjectItems IsNot Nothing Then
                 Scan(item.ProjectItems)
             ElseIf Regex.IsMatch(name, "\.(c|cc|cpp|cxx|h|hh|hpp|hxx|inl)$", RegexOptions.IgnoreCase) Then
+                ' The namespaces open at a line, each with the brace depth before its own line.
+                Dim open As New Stack(Of KeyValuePair(Of CodeElement, Integer))
+                Dim depth As Integer = 0
                 For Each line As String In File.ReadAllLines(name)
                     For Each kind As KeyValuePair(Of EnvDTE.vsCMElement, Regex) In kinds
                         Dim m As Match = kind.Value.Match(line)
-                        If m.Success Then elements.Add(Make(Of CodeElement)(m.Groups(1).Value, kind.Key))
+                        If Not m.Success Then Continue For
+                        Dim found As CodeElement = Make(Of CodeElement)(m.Groups(1).Value, kind.Key)
+                        If open.Count = 0 Then elements.Add(found) Else open.Peek().Key.Children.elements.Add(found)
+                        If kind.Key = EnvDTE.vsCMElement.vsCMElementNamespace Then open.Push(New KeyValuePair(Of CodeElement, Integer)(found, depth))
                     Next
+                    depth += line.Count(Function(c) c = "{"c) - line.Count(Function(c) c = "}"c)
+                    Do While open.Count > 0 AndAlso line.Contains("}") AndAlso depth <= open.Peek().Value
+                        open.Pop()
+                    Loop
                 Next
             End If
         Next
@@ -145,6 +165,7 @@ End Class
 Public Class CodeElement
     Public ReadOnly Property Name As String
     Public ReadOnly Property Kind As EnvDTE.vsCMElement
+    Public ReadOnly Property Children As CodeElements = Make(Of CodeElements)()
 
     Public Sub New(ByVal elementName As String, ByVal elementKind As EnvDTE.vsCMElement)
         Name = elementName

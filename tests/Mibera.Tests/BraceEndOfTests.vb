@@ -5,18 +5,23 @@ Public Class BraceEndOfTests
     Private Shared ReadOnly code As String = Lines(
         "int area(int w, int h)",
         "{",
-        "    int a = 0;",
-        "    if (w > 0) {",
-        "        a = w;",
-        "        a = a * h;",
-        "    }",
-        "    while (a > 100)",
+        "    int diff = 0;",
+        "    while (diff < h)",
         "    {",
-        "        a = a / 2;",
+        "        diff = diff + w;",
+        "        w = w - 1;",
+        "    }",
+        "    if (w > 0) {",
+        "        diff = w;",
+        "        diff = diff * h;",
         "    }",
         "    for (;;) {",
         "        break;",
-        "    } return a;",
+        "    }",
+        "    switch (w) {",
+        "    case 1:",
+        "        w = 2;",
+        "    } return diff;",
         "}")
 
     ''' <summary>Presses Enter at the end of the line and gives that line as it is saved.</summary>
@@ -29,21 +34,24 @@ Public Class BraceEndOfTests
         Return saved(line - 1)
     End Function
 
-    <Fact>
-    Public Sub EnterAfterAClosingBraceAppendsItsStatement()
-        Assert.Equal("    } // if (w > 0)", EnterAfter(7, True))
+    ' The statement is found on a line above the opening brace, or on the brace's own line.
+    <Theory>
+    <InlineData(8, "    } // while (diff < h)")>
+    <InlineData(12, "    } // if (w > 0)")>
+    Public Sub EnterAfterAClosingBraceAppendsItsStatement(ByVal line As Integer, ByVal expected As String)
+        Assert.Equal(expected, EnterAfter(line, True))
     End Sub
 
     <Theory>
-    <InlineData(11)>
-    <InlineData(14)>
     <InlineData(15)>
-    Public Sub TooNearBlocksTextAfterTheBraceAndFirstColumnBracesAreLeftAlone(ByVal line As Integer)
+    <InlineData(19)>
+    <InlineData(20)>
+    Public Sub TooNearBlocksTextAfterTheBraceAndFunctionBodiesAreLeftAlone(ByVal line As Integer)
         Assert.Equal(code.Split(vbLf(0))(line - 1), EnterAfter(line, True))
     End Sub
 
     <Fact>
     Public Sub NothingIsAppendedWhileSwitchedOff()
-        Assert.Equal("    }", EnterAfter(7, False))
+        Assert.Equal("    }", EnterAfter(12, False))
     End Sub
 End Class

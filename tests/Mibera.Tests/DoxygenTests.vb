@@ -68,6 +68,21 @@ Public Class DoxygenTests
     End Sub
 
     <Fact>
+    Public Sub WithNoSavedSolutionDoxygenDoesNothingAndDoxyCommentTakesTheAddInTemplates()
+        Dim host As New VsHost.Host("")
+        Dim tool As New Doxygen()
+        tool.setApplicationObject(host.Dte)
+        tool.runDoxygen()
+        Assert.Empty(host.Dte.ItemOperations.Opened)
+
+        Dim loose As String = Path.Combine(Path.GetTempPath(), Guid.NewGuid().ToString("N") & ".h")
+        File.WriteAllText(loose, Lines("#pragma once", "int f(int a);"))
+        host.Open(loose, 2)
+        Assert.True(host.Run("DoxyComment"))
+        Assert.EndsWith(Lines(" * \param a ", " * \return ", " */", "int f(int a);"), File.ReadAllText(loose))
+    End Sub
+
+    <Fact>
     Public Sub CheckingWinHelpChecksHtmlAndUncheckingLeavesIt()
         Dim dialog As New DoxyDialog()
         Dim html As CheckBox = CType(dialog.Controls.Find("generatehtml", True)(0), CheckBox)
@@ -103,6 +118,22 @@ Public Class DoxygenTests
     <Fact>
     Public Sub DoxyCommentReadsAParameterListOverTwoLines()
         Assert.Contains(Lines(" * \param a ", " * \param b ", " * \return ", " */", "int subtract("), CommentOn(8))
+    End Sub
+
+    <Fact>
+    Public Sub DoxyCommentWithNoClosingParenthesisBelowSaysSoAndInsertsNothing()
+        Dim host As VsHost.Host = NewHost(False, "Calc/open.h", "int broken(int a,")
+        host.Open(Path.Combine(Folder(host), "Calc/open.h"), 1)
+        ' On a thread of its own, so that a search that never ends fails the test.
+        Dim worker As New Threading.Thread(Sub()
+                                               host.Press("OK")
+                                               host.Run("DoxyComment")
+                                           End Sub) With {.IsBackground = True}
+        worker.SetApartmentState(Threading.ApartmentState.STA)
+        worker.Start()
+
+        Assert.True(worker.Join(30000))
+        Assert.Equal("int broken(int a,", File.ReadAllText(Path.Combine(Folder(host), "Calc/open.h")))
     End Sub
 
     <Fact>

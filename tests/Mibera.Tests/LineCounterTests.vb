@@ -17,11 +17,12 @@ Public Class LineCounterTests
 
     <Fact>
     Public Sub LineCounterReportsEachProjectAndTheSolutionAndOpensIt()
-        Dim host As VsHost.Host = NewHost(False, "Calc/a.cpp", Lines("int a;", "", "// b"), "Shapes/b.h", "int b;")
+        Dim host As VsHost.Host = NewHost(False, "Calc/a.cpp", Lines("int a;", "", "// b"), "Calc/notes.txt", "not code", "Shapes/b.h", "int b;")
         Dim text As String = Report(host)
 
         Assert.Contains("<h2>Calc</h2>", text)
         Assert.Contains("<td>Project Total (1 files)</td><td  align=right>1</td><td  align=right>1</td>", text)
+        Assert.DoesNotContain("notes.txt", text)
         Assert.Contains("<h2>Shapes</h2>", text)
         Assert.Contains("<td>Solution Total (2 files)</td><td  align=right>2</td><td  align=right>1</td>", text)
         Assert.EndsWith("linestat.html", host.Dte.ItemOperations.Opened.Single())

@@ -4,7 +4,7 @@ Imports Xunit
 Public Class UserTypeTests
     Private Shared Function LoadCode() As VsHost.Host
         Return NewHost(False,
-            "Calc/calc.h", Lines("#define CALC_MAX 100", "class Calculator", "{", "    int add(int a);", "};", "int subtract(int a, int b);"),
+            "Calc/calc.h", Lines("#define CALC_MAX 100", "namespace calc {", "class Calculator", "{", "    int add(int a);", "};", "int subtract(int a, int b);", "}"),
             "Shapes/shapes.h", Lines("struct Point", "{", "    int x;", "};", "void draw(Point p);"))
     End Function
 
@@ -34,6 +34,15 @@ Public Class UserTypeTests
         host.Dte.VCLanguageManager.Keywords = {"kept"}
 
         host.Run("UserType")
+        Assert.Equal({"kept"}, host.Dte.VCLanguageManager.Keywords)
+    End Sub
+
+    <Fact>
+    Public Sub UserTypeDeleteWithNoSavedSolutionLeavesTheKeywords()
+        Dim host As New VsHost.Host("")
+        host.Dte.VCLanguageManager.Keywords = {"kept"}
+
+        Assert.True(host.Run("UserTypeDelete"))
         Assert.Equal({"kept"}, host.Dte.VCLanguageManager.Keywords)
     End Sub
 End Class
