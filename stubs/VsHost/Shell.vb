@@ -120,15 +120,12 @@ Public Class StatusBar
     Public Property Text As String
 End Class
 
+''' <summary>Nothing is undone here, so opening and closing an undo step do nothing.</summary>
 Public Class UndoContext
-    Public ReadOnly Property IsOpen As Boolean
-
     Public Sub Open(ByVal name As String, ByVal strict As Boolean)
-        _IsOpen = True
     End Sub
 
     Public Sub Close()
-        _IsOpen = False
     End Sub
 End Class
 
