@@ -36,18 +36,18 @@ Public Class BraceEndOf
         End If
 
 
-        If (Hint And &H1) <> 0 Then
+        If (Hint And EnvDTE.vsTextChanged.vsTextChangedMultiLine) <> 0 Then
             Debug.WriteLine("multiline changed")
             Exit Sub
         End If
 
-        If (Hint And &H8) <> 0 Then
+        If (Hint And EnvDTE.vsTextChanged.vsTextChangedReplaceAll) <> 0 Then
             Debug.WriteLine("replace all")
             Exit Sub
         End If
 
 
-        If (Hint And &H20) <> 0 Then
+        If (Hint And EnvDTE.vsTextChanged.vsTextChangedFindStarting) <> 0 Then
             Debug.WriteLine("find")
             Exit Sub
         End If
@@ -86,7 +86,7 @@ Public Class BraceEndOf
                         Selection.GotoLine(StartPoint.Line, False)
                         ' FindPattern leaves the brace selected, so ActivePoint below is the spot
                         ' right after the brace where the comment goes.
-                        Selection.FindPattern("}", 0, Nothing)
+                        Selection.FindPattern("}", EnvDTE.vsFindOptions.vsFindOptionsNone, Nothing)
                     End If
 
                     Dim braceline As Integer = Selection.ActivePoint.Line

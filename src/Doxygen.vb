@@ -563,7 +563,7 @@ Public Class Doxygen
     Dim dw As StreamWriter
 
     ' The UIHierarchy of this tool window gives the items currently selected in it.
-    Dim sel As UIHierarchy = CType(applicationObject.Windows.Item("{3AE79031-E1BC-11D0-8F78-00A0C9110057}").Object, UIHierarchy)
+    Dim sel As UIHierarchy = CType(applicationObject.Windows.Item(EnvDTE.Constants.vsWindowKindSolutionExplorer).Object, UIHierarchy)
     Dim item2 As UIHierarchyItem
     Dim prj As Project
 

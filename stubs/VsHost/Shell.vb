@@ -74,7 +74,6 @@ Public Class Window
 End Class
 
 Public Class Windows
-    Private Const solutionExplorer As String = "{3AE79031-E1BC-11D0-8F78-00A0C9110057}"
     Private ReadOnly dte As DTE
 
     Public Sub New(ByVal owner As DTE)
@@ -82,7 +81,7 @@ Public Class Windows
     End Sub
 
     Public Function Item(ByVal index As Object) As Window
-        If Not solutionExplorer.Equals(index) Then Throw New ArgumentException("no window " & index.ToString())
+        If Not EnvDTE.Constants.vsWindowKindSolutionExplorer.Equals(index) Then Throw New ArgumentException("no window " & index.ToString())
         Return Make(Of Window)(dte.SolutionExplorer)
     End Function
 End Class
