@@ -157,7 +157,7 @@ Public Class Doxygen
             If (params.IndexOfAny(trimassignmentschars) >= 0) Then
               singlepara = params.Substring(0, params.IndexOfAny(trimassignmentschars))
             Else
-              singlepara = params.ToString
+              singlepara = params
             End If
             singlepara = singlepara.Trim(trimassignmentschars).Trim(trimbraceschars)
             If (singlepara.LastIndexOfAny(trimbraceschars) >= 0) Then
@@ -204,8 +204,8 @@ Public Class Doxygen
     Dim ln as String = ""
     if (File.Exists(applicationObject.ActiveDocument.Path+"\"+filename)) then
        filn = applicationObject.ActiveDocument.Path + "\" + filename
-    elseif (CType(applicationObject.Solution,EnvDTE._Solution).FullName <> "" AndAlso File.Exists(Path.GetDirectoryName(CType(applicationObject.Solution,EnvDTE._Solution).FullName)+"\"+filename)) then
-       filn = Path.GetDirectoryName(CType(applicationObject.Solution,EnvDTE._Solution).FullName)+"\"+filename
+    elseif (applicationObject.Solution.FullName <> "" AndAlso File.Exists(Path.GetDirectoryName(applicationObject.Solution.FullName)+"\"+filename)) then
+       filn = Path.GetDirectoryName(applicationObject.Solution.FullName)+"\"+filename
     elseif (File.Exists(Registry.LocalMachine.OpenSubKey(applicationObject.RegistryRoot + "\AddIns\Mibera.Tools",false).GetValue("SatelliteDLLPath", " ") + "\" + filename)) then
         filn = Registry.LocalMachine.OpenSubKey(applicationObject.RegistryRoot + "\AddIns\Mibera.Tools",false).GetValue("SatelliteDLLPath", " ") + "\" + filename
     else
@@ -227,8 +227,8 @@ Public Class Doxygen
     dim filn as string
     if (File.Exists(applicationObject.ActiveDocument.Path+"\"+filename)) then
        filn = applicationObject.ActiveDocument.Path + "\" + filename
-    elseif (CType(applicationObject.Solution,EnvDTE._Solution).FullName <> "" AndAlso File.Exists(Path.GetDirectoryName(CType(applicationObject.Solution,EnvDTE._Solution).FullName)+"\"+filename)) then
-       filn = Path.GetDirectoryName(CType(applicationObject.Solution,EnvDTE._Solution).FullName)+"\"+filename
+    elseif (applicationObject.Solution.FullName <> "" AndAlso File.Exists(Path.GetDirectoryName(applicationObject.Solution.FullName)+"\"+filename)) then
+       filn = Path.GetDirectoryName(applicationObject.Solution.FullName)+"\"+filename
     elseif (File.Exists(Registry.LocalMachine.OpenSubKey(applicationObject.RegistryRoot + "\AddIns\Mibera.Tools",false).GetValue("SatelliteDLLPath", " ") + "\" + filename)) then
         filn = Registry.LocalMachine.OpenSubKey(applicationObject.RegistryRoot + "\AddIns\Mibera.Tools",false).GetValue("SatelliteDLLPath", " ") + "\" + filename
     else
@@ -273,10 +273,10 @@ Public Class Doxygen
     Dim dw As StreamWriter
 
     ' With no saved solution there is no folder to document.
-    If CType(applicationObject.Solution, EnvDTE._Solution).FullName = "" Then Exit Sub
+    If applicationObject.Solution.FullName = "" Then Exit Sub
     ' The docPath folder holds both configuration files, and after the ChDir below it is also
     ' the working directory for the doxygen.exe run.
-    docPath = Path.GetDirectoryName(CType(applicationObject.Solution, EnvDTE._Solution).FullName) + "\"
+    docPath = Path.GetDirectoryName(applicationObject.Solution.FullName) + "\"
 
     If Not File.Exists(docPath & "Doxyfile.cfg") Then 'Doxyfile.cfg does not exist, create it
       dw = File.CreateText(docPath & "Doxyfile.cfg")
@@ -452,7 +452,7 @@ Public Class Doxygen
 
     ' The dialog values come before the appended Doxyfile.cfg text, and Doxygen keeps the last
     ' assignment of a tag. A tag also set in Doxyfile.cfg therefore overrides the dialog value.
-    dw.WriteLine("PROJECT_NAME = " + Path.GetFileNameWithoutExtension(CType(applicationObject.Solution, EnvDTE._Solution).FullName))
+    dw.WriteLine("PROJECT_NAME = " + Path.GetFileNameWithoutExtension(applicationObject.Solution.FullName))
     dw.WriteLine("OUTPUT_LANGUAGE = " + dd.languageBox.SelectedItem)
     dw.WriteLine("EXTRACT_PRIVATE = " + Check(dd.privateCheck))
     dw.WriteLine("HIDE_UNDOC_MEMBERS = " + Check(dd.hide_undoc_members))
@@ -488,7 +488,7 @@ Public Class Doxygen
 
     ' Each project is handled inside its own Try, so a project whose items cannot be listed adds
     ' no INPUT lines but still gets an IMAGE_PATH entry.
-    For Each prj As Project In CType(applicationObject.Solution, EnvDTE._Solution)
+    For Each prj As Project In applicationObject.Solution
       Dim myFiles As FileList
       Dim strFile As String
 
@@ -515,7 +515,7 @@ Public Class Doxygen
         dw.WriteLine("IMAGE_PATH += """ + Path.GetDirectoryName(prj.FullName) + "/""")
       Catch
         ' If the project folder cannot be read, the solution folder is used instead.
-        dw.WriteLine("IMAGE_PATH += """ + Path.GetDirectoryName(CType(applicationObject.Solution, EnvDTE._Solution).FullName) + "/""")
+        dw.WriteLine("IMAGE_PATH += """ + Path.GetDirectoryName(applicationObject.Solution.FullName) + "/""")
       End Try
     Next
 
