@@ -53,9 +53,6 @@ Public Class BraceEndOf
         End If
 
 
-        Dim textDoc As EnvDTE.Document = applicationObject.ActiveDocument
-
-
         Dim tmp As String
         Dim index As Integer
         Dim activeline As Integer = Selection.ActivePoint.Line
@@ -190,8 +187,6 @@ Public Class BraceEndOf
                     Selection.Insert(" // ")
                     Selection.Insert(tmp)
                     Selection.MoveToLineAndOffset(activeline, activecol)
-
-                    textDoc = Nothing
                 Else
                     Debug.WriteLine("no closing brace found")
                     Selection.MoveToLineAndOffset(activeline, activecol)

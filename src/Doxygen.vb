@@ -49,12 +49,10 @@ Public Class Doxygen
   Public Sub insertComments()
 
     Dim sel As EnvDTE.TextSelection
-    Dim doc As EnvDTE.Document
     Dim txt As String
     Dim indent As String
 
     sel = CType(applicationObject.ActiveDocument.Selection, EnvDTE.TextSelection)
-    doc = applicationObject.ActiveDocument
     ' With nothing selected, the whole current line is taken as the declaration.
     If (sel.IsEmpty) Then sel.SelectLine()
 
@@ -189,7 +187,6 @@ Public Class Doxygen
       MsgBox("no class, method or function prototype found!")
       Exit Sub
     End If
-    doc = Nothing
 
   End Sub
 

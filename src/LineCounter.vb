@@ -11,7 +11,6 @@ Public Class FileList
             Return
         End If
         Dim projectItem As ProjectItem
-        Dim filenames As Array = Array.CreateInstance(GetType(String), 3)
         Dim s As String
 
         For Each projectItem In projectItems
