@@ -34,18 +34,18 @@ Public Class LineCounter
     End Sub
     Public Sub run()
         Try
-            Dim totalcodelines, totalcommentedlines, totalblanklines, totalinlinecomments As Long
-            Dim codelines, commentedlines, blanklines, inlinecomments As Long
+            Dim totalcodelines, totalcommentedlines, totalblanklines, totallines As Long
+            Dim codelines, commentedlines, blanklines, lines As Long
             Dim s As String
             Dim proj As EnvDTE.Project
             Dim f As System.IO.StreamWriter
             Dim sr As System.IO.StreamReader
             Dim ePercent As Double
-            Dim nCodeTotal, nCommentTotal, nBlankTotal, nInlineCommentTotal, nFileCount, nSolutionFiles As Long
+            Dim nCodeTotal, nCommentTotal, nBlankTotal, nLineTotal, nFileCount, nSolutionFiles As Long
             totalcodelines = 0
             totalblanklines = 0
             totalcommentedlines = 0
-            totalinlinecomments = 0
+            totallines = 0
             nSolutionFiles = 0
             Try
                 ' Any failure here is ignored. If the folder is missing, CreateText below
@@ -72,7 +72,7 @@ Public Class LineCounter
                     ' Per-project totals restart for each project. Solution totals accumulate
                     ' across all of them.
                     nCodeTotal = 0
-                    nInlineCommentTotal = 0
+                    nLineTotal = 0
                     nCommentTotal = 0
                     nFileCount = 0
                     nBlankTotal = 0
@@ -86,7 +86,7 @@ Public Class LineCounter
                             codelines = 0
                             commentedlines = 0
                             blanklines = 0
-                            inlinecomments = 0
+                            lines = 0
                             ' Reset for each file so an unclosed block cannot carry into the
                             ' next file.
                             Dim bInComment As Boolean
@@ -109,7 +109,7 @@ Public Class LineCounter
                                 s = s.Trim()
                                 ' Counts every line read, so after the file it equals the
                                 ' file's total line count.
-                                inlinecomments = inlinecomments + 1
+                                lines = lines + 1
                                 If s.IndexOf("/*") >= 0 Then
                                     If s.IndexOf("//") >= 0 Then
                                         If s.IndexOf("//") > s.IndexOf("/*") Then
@@ -141,22 +141,22 @@ Public Class LineCounter
                             ' The third column is code + commented + blank - total lines.
                             ' Example: 4 plain code lines, 2 code lines with a trailing //, 2
                             ' lines starting with //, 2 blank lines give 6 + 4 + 2 - 10 = 2.
-                            f.WriteLine("<td  align=right>" & codelines.ToString("#####0") & "</td><td  align=right>" & commentedlines.ToString("#####0") & "</td><td  align=right>" & (codelines + commentedlines + blanklines - inlinecomments).ToString("#####0") & "</td><td  align=right>" & blanklines.ToString("#####0") & "</td><td  align=right>" & ePercent.ToString("#####0.00") & "</td>")
+                            f.WriteLine("<td  align=right>" & codelines.ToString("#####0") & "</td><td  align=right>" & commentedlines.ToString("#####0") & "</td><td  align=right>" & (codelines + commentedlines + blanklines - lines).ToString("#####0") & "</td><td  align=right>" & blanklines.ToString("#####0") & "</td><td  align=right>" & ePercent.ToString("#####0.00") & "</td>")
                             f.WriteLine("</tr>")
                             nCodeTotal = (nCodeTotal + codelines)
                             nCommentTotal = (nCommentTotal + commentedlines)
                             nBlankTotal = (nBlankTotal + blanklines)
-                            nInlineCommentTotal = (nInlineCommentTotal + inlinecomments)
+                            nLineTotal = (nLineTotal + lines)
                         Next
                     End If
                     ePercent = nCommentTotal / nCodeTotal
-                    f.WriteLine("<tr bgcolor=#bbbbbb><td>Project Total (" & nFileCount.ToString("######0") & " files)</td><td  align=right>" & nCodeTotal.ToString("#####0") & "</td><td  align=right>" & nCommentTotal.ToString("#####0") & "</td><td  align=right>" & (nCodeTotal + nCommentTotal + nBlankTotal - nInlineCommentTotal).ToString("#####0") & "</td><td  align=right>" & nBlankTotal.ToString("#####0") & "</td><td  align=right>" & ePercent.ToString("#####0.00") & "</td>")
+                    f.WriteLine("<tr bgcolor=#bbbbbb><td>Project Total (" & nFileCount.ToString("######0") & " files)</td><td  align=right>" & nCodeTotal.ToString("#####0") & "</td><td  align=right>" & nCommentTotal.ToString("#####0") & "</td><td  align=right>" & (nCodeTotal + nCommentTotal + nBlankTotal - nLineTotal).ToString("#####0") & "</td><td  align=right>" & nBlankTotal.ToString("#####0") & "</td><td  align=right>" & ePercent.ToString("#####0.00") & "</td>")
                     f.WriteLine("</tr>")
                     f.WriteLine("</table>")
                     totalcodelines = (totalcodelines + nCodeTotal)
                     totalcommentedlines = (totalcommentedlines + nCommentTotal)
                     totalblanklines = (totalblanklines + nBlankTotal)
-                    totalinlinecomments = (totalinlinecomments + nInlineCommentTotal)
+                    totallines = (totallines + nLineTotal)
                     nSolutionFiles = (nSolutionFiles + nFileCount)
                 Next
             Catch
@@ -168,7 +168,7 @@ Public Class LineCounter
                 ePercent = totalcommentedlines / totalcodelines
                 f.WriteLine("<h2>Solution Total</h2>")
                 f.WriteLine("<table border=1 cellspacing=3 cellpadding=0><tr bgcolor=#bbffff><td>Files</td><td>code lines</td><td>commented lines</td><td>code and comments</td><td>blank lines</td><td>comment code ratio</td></tr>")
-                f.WriteLine("<tr bgcolor=#bbbbbb><td>Solution Total (" & nSolutionFiles.ToString("######0") & " files)</td><td  align=right>" & totalcodelines.ToString("#####0") & "</td><td  align=right>" & totalcommentedlines.ToString("#####0") & "</td><td  align=right>" & (totalcodelines + totalcommentedlines + totalblanklines - totalinlinecomments).ToString("#####0") & "</td><td  align=right>" & totalblanklines.ToString("#####0") & "</td><td  align=right>" & ePercent.ToString("#####0.00") & "</td>")
+                f.WriteLine("<tr bgcolor=#bbbbbb><td>Solution Total (" & nSolutionFiles.ToString("######0") & " files)</td><td  align=right>" & totalcodelines.ToString("#####0") & "</td><td  align=right>" & totalcommentedlines.ToString("#####0") & "</td><td  align=right>" & (totalcodelines + totalcommentedlines + totalblanklines - totallines).ToString("#####0") & "</td><td  align=right>" & totalblanklines.ToString("#####0") & "</td><td  align=right>" & ePercent.ToString("#####0.00") & "</td>")
                 f.WriteLine("</body>")
                 f.Close()
                 applicationObject.ItemOperations.Navigate(IO.Path.GetDirectoryName(applicationObject.Solution.FullName) & "\Doc\linestat.html", EnvDTE.vsNavigateOptions.vsNavigateOptionsNewWindow)

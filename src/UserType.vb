@@ -49,18 +49,18 @@ Public Class UserType
                         ' count too.
                         Dim elements As New Queue(Of CodeElement)(proj.CodeModel.CodeElements.Cast(Of CodeElement)())
                         While elements.Count > 0
-                            Dim class1 As CodeElement = elements.Dequeue()
+                            Dim element As CodeElement = elements.Dequeue()
                             Try
-                                If class1.Kind = vsCMElement.vsCMElementClass Then
-                                    outfile.WriteLine(class1.Name)
-                                ElseIf class1.Kind = vsCMElement.vsCMElementStruct Then
-                                    outfile.WriteLine(class1.Name)
-                                ElseIf class1.Kind = vsCMElement.vsCMElementFunction Then
-                                    outfile.WriteLine(class1.Name)
-                                ElseIf class1.Kind = vsCMElement.vsCMElementMacro Then
-                                    outfile.WriteLine(class1.Name)
-                                ElseIf class1.Kind = vsCMElement.vsCMElementNamespace Then
-                                    For Each member As CodeElement In class1.Children
+                                If element.Kind = vsCMElement.vsCMElementClass Then
+                                    outfile.WriteLine(element.Name)
+                                ElseIf element.Kind = vsCMElement.vsCMElementStruct Then
+                                    outfile.WriteLine(element.Name)
+                                ElseIf element.Kind = vsCMElement.vsCMElementFunction Then
+                                    outfile.WriteLine(element.Name)
+                                ElseIf element.Kind = vsCMElement.vsCMElementMacro Then
+                                    outfile.WriteLine(element.Name)
+                                ElseIf element.Kind = vsCMElement.vsCMElementNamespace Then
+                                    For Each member As CodeElement In element.Children
                                         elements.Enqueue(member)
                                     Next
                                 End If
