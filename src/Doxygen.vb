@@ -196,7 +196,7 @@ Public Class Doxygen
   ''' line of the file is returned, and an empty string is returned if the file is found nowhere.
   ''' </summary>
   Public Function loadstring(ByVal filename As String) As String
-    dim sw as StreamReader
+    dim sr as StreamReader
     dim filn as string
     Dim ln as String = ""
     if (File.Exists(applicationObject.ActiveDocument.Path+"\"+filename)) then
@@ -208,9 +208,9 @@ Public Class Doxygen
     else
        Return ln
     end if
-    sw = File.OpenText(filn)
-    ln = sw.ReadLine()
-    sw.Close()
+    sr = File.OpenText(filn)
+    ln = sr.ReadLine()
+    sr.Close()
     Return ln
 
   End Function
@@ -220,7 +220,7 @@ Public Class Doxygen
   ''' and inserts nothing.
   ''' </summary>
   Public Sub LoadAndInsertFile(ByVal sel As EnvDTE.TextSelection, ByVal indent As String, ByVal filename As String)
-    dim sw as StreamReader
+    dim sr as StreamReader
     dim filn as string
     if (File.Exists(applicationObject.ActiveDocument.Path+"\"+filename)) then
        filn = applicationObject.ActiveDocument.Path + "\" + filename
@@ -232,10 +232,10 @@ Public Class Doxygen
        MsgBox("the file " + filename + " couldn't be found! Please reinstall the MiberaTools!")
        Exit Sub
     end if
-    sw = File.OpenText(filn)
+    sr = File.OpenText(filn)
     ' Disposing closes the file also when a tag's value can't be had.
-    Using sw
-    Dim ln As String = sw.ReadLine()
+    Using sr
+    Dim ln As String = sr.ReadLine()
 
       While ln IsNot Nothing
          ' Lines starting with "#" are template comments and are never inserted.
@@ -254,7 +254,7 @@ Public Class Doxygen
             sel.Insert(System.Environment.UserName)
           end if
          End If
-         ln = sw.ReadLine
+         ln = sr.ReadLine
       End While
     End Using
   End Sub
@@ -265,8 +265,8 @@ Public Class Doxygen
   ''' then the contents of Doxyfile.cfg.
   ''' </summary>
   Public Sub runDoxygen()
-    Dim tmppath As String = Registry.LocalMachine.OpenSubKey(applicationObject.RegistryRoot + "\AddIns\Mibera.Tools",false).GetValue("SatelliteDLLPath", ".")
-    Dim sw As StreamReader
+    Dim addinPath As String = Registry.LocalMachine.OpenSubKey(applicationObject.RegistryRoot + "\AddIns\Mibera.Tools",false).GetValue("SatelliteDLLPath", ".")
+    Dim sr As StreamReader
     Dim dw As StreamWriter
 
     ' With no saved solution there is no folder to document.
@@ -325,7 +325,7 @@ Public Class Doxygen
       dw.WriteLine("HTML_FILE_EXTENSION = ")
       dw.WriteLine("HTML_HEADER = ")
       ' The footer is taken from the add-in folder, not from the solution.
-      dw.WriteLine("HTML_FOOTER = """ & tmppath & "/footer.html""")
+      dw.WriteLine("HTML_FOOTER = """ & addinPath & "/footer.html""")
       dw.WriteLine("HTML_STYLESHEET = ")
       dw.WriteLine("HTML_ALIGN_MEMBERS = YES")
       dw.WriteLine("BINARY_TOC = NO")
@@ -466,7 +466,7 @@ Public Class Doxygen
     dw.WriteLine("GENERATE_BUGLIST = " + Check(dd.buglist))
     ' Graph drawing is switched on in Doxyfile.cfg, and the dot tool is looked up in the add-in
     ' folder.
-    dw.WriteLine("DOT_PATH = """ & tmppath & "/""")
+    dw.WriteLine("DOT_PATH = """ & addinPath & "/""")
     dw.WriteLine("SOURCE_BROWSER = " + Check(dd.sourcebrowser))
     dw.WriteLine("INLINE_SOURCES = " + Check(dd.sourcesinline))
     dw.WriteLine("REFERENCED_BY_RELATION = " + Check(dd.referencedby))
@@ -474,7 +474,7 @@ Public Class Doxygen
     dw.WriteLine("GENERATE_HTML = " + Check(dd.generatehtml))
     dw.WriteLine("GENERATE_HTMLHELP = " + Check(dd.generatewinhelp))
     dw.WriteLine("GENERATE_CHI = NO")
-    dw.WriteLine("HHC_LOCATION = """ & tmppath & "\hhc.exe""")
+    dw.WriteLine("HHC_LOCATION = """ & addinPath & "\hhc.exe""")
     dw.WriteLine("GENERATE_LATEX = " + Check(dd.generateLatex))
     dw.WriteLine("GENERATE_RTF = " + Check(dd.generatertf))
     dw.WriteLine("GENERATE_XML = " + Check(dd.generatexml))
@@ -517,9 +517,9 @@ Public Class Doxygen
     Next
 
     ' The stored defaults are appended last, after all generated lines.
-    sw = File.OpenText(docPath & "Doxyfile.cfg")
-    dw.Write(sw.ReadToEnd)
-    sw.Close()
+    sr = File.OpenText(docPath & "Doxyfile.cfg")
+    dw.Write(sr.ReadToEnd)
+    sr.Close()
     dw.Flush()
     dw.Close()
 
@@ -530,7 +530,7 @@ Public Class Doxygen
     Try
       ' Passing True for wait blocks until doxygen.exe exits, so the output pages exist before
       ' they are opened below.
-      Shell("""" & tmppath & "\doxygen.exe"" Doxyfile", AppWinStyle.NormalFocus, True)
+      Shell("""" & addinPath & "\doxygen.exe"" Doxyfile", AppWinStyle.NormalFocus, True)
     Catch
     End Try
     Try
@@ -555,20 +555,20 @@ Public Class Doxygen
   ''' configuration files are placed in that project's folder.
   ''' </summary>
   Public Sub runDoxygenOnProject()
-    Dim tmppath As String = Registry.LocalMachine.OpenSubKey(applicationObject.RegistryRoot + "\AddIns\Mibera.Tools",false).GetValue("SatelliteDLLPath", ".")
-    Dim sw As StreamReader
+    Dim addinPath As String = Registry.LocalMachine.OpenSubKey(applicationObject.RegistryRoot + "\AddIns\Mibera.Tools",false).GetValue("SatelliteDLLPath", ".")
+    Dim sr As StreamReader
     Dim dw As StreamWriter
 
     ' The UIHierarchy of this tool window gives the items currently selected in it.
     Dim sel As UIHierarchy = CType(applicationObject.Windows.Item(EnvDTE.Constants.vsWindowKindSolutionExplorer).Object, UIHierarchy)
-    Dim item2 As UIHierarchyItem
+    Dim selectedItem As UIHierarchyItem
     Dim prj As Project
 
     ' Items that are not projects are skipped. If several projects are selected, the last one
     ' wins.
-    For Each item2 In sel.SelectedItems
-      If TypeOf item2.Object Is Project Then
-        prj = CType(item2.Object, Project)
+    For Each selectedItem In sel.SelectedItems
+      If TypeOf selectedItem.Object Is Project Then
+        prj = CType(selectedItem.Object, Project)
       End If
     Next
 
@@ -628,7 +628,7 @@ Public Class Doxygen
       dw.WriteLine("HTML_OUTPUT = ")
       dw.WriteLine("HTML_FILE_EXTENSION = ")
       dw.WriteLine("HTML_HEADER = ")
-      dw.WriteLine("HTML_FOOTER = """ & tmppath & "/footer.html""")
+      dw.WriteLine("HTML_FOOTER = """ & addinPath & "/footer.html""")
       dw.WriteLine("HTML_STYLESHEET = ")
       dw.WriteLine("HTML_ALIGN_MEMBERS = YES")
       dw.WriteLine("BINARY_TOC = NO")
@@ -761,7 +761,7 @@ Public Class Doxygen
     dw.WriteLine("TAB_SIZE = " + dd.tabsize.Text)
     dw.WriteLine("GENERATE_TODOLIST = " + Check(dd.todo))
     dw.WriteLine("GENERATE_BUGLIST = " + Check(dd.buglist))
-    dw.WriteLine("DOT_PATH = """ & tmppath & "/""")
+    dw.WriteLine("DOT_PATH = """ & addinPath & "/""")
     dw.WriteLine("SOURCE_BROWSER = " + Check(dd.sourcebrowser))
     dw.WriteLine("INLINE_SOURCES = " + Check(dd.sourcesinline))
     dw.WriteLine("REFERENCED_BY_RELATION = " + Check(dd.referencedby))
@@ -769,7 +769,7 @@ Public Class Doxygen
     dw.WriteLine("GENERATE_HTML = " + Check(dd.generatehtml))
     dw.WriteLine("GENERATE_HTMLHELP = " + Check(dd.generatewinhelp))
     dw.WriteLine("GENERATE_CHI = NO")
-    dw.WriteLine("HHC_LOCATION = """ & tmppath & "\hhc.exe""")
+    dw.WriteLine("HHC_LOCATION = """ & addinPath & "\hhc.exe""")
     dw.WriteLine("GENERATE_LATEX = " + Check(dd.generateLatex))
     dw.WriteLine("GENERATE_RTF = " + Check(dd.generatertf))
     dw.WriteLine("GENERATE_XML = " + Check(dd.generatexml))
@@ -802,16 +802,16 @@ Public Class Doxygen
       dw.WriteLine("IMAGE_PATH += """ + Path.GetDirectoryName(prj.FullName) + "/""")
     Catch
     End Try
-    sw = File.OpenText(docPath & "Doxyfile.cfg")
-    dw.Write(sw.ReadToEnd)
-    sw.Close()
+    sr = File.OpenText(docPath & "Doxyfile.cfg")
+    dw.Write(sr.ReadToEnd)
+    sr.Close()
     dw.Flush()
     dw.Close()
 
     ChDrive(docPath.Substring(0, 1))
     ChDir(docPath)
     Try
-      Shell("""" & tmppath & "\doxygen.exe"" Doxyfile", AppWinStyle.NormalFocus, True)
+      Shell("""" & addinPath & "\doxygen.exe"" Doxyfile", AppWinStyle.NormalFocus, True)
     Catch
     End Try
     Try
