@@ -120,7 +120,6 @@ Public Class BraceEndOf
                     tmp = Selection.Text.Trim + tmp
                     If tmp.LastIndexOf("{") >= 0 Then tmp = tmp.Substring(0, tmp.LastIndexOf("{"))
 
-                    Dim closing As Integer = tmp.IndexOf("}")
                     If tmp.IndexOf("}") >= 0 Then
                         Debug.WriteLine("closing bracket found instead of if, while, for or switch")
                         Selection.MoveToLineAndOffset(activeline, activecol)
@@ -141,9 +140,6 @@ Public Class BraceEndOf
                             End If
                         End If
                     End If
-
-                    ' if/else if
-                    If closing >= 0 And index > closing Then index = -1
 
                     While index < 0 And Selection.TopPoint.Line > 1
                         Selection.LineUp(False)
