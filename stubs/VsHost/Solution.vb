@@ -98,17 +98,11 @@ Public Class ProjectItem
 End Class
 
 Public Class CodeModel
-    Private ReadOnly project As Project
+    Public ReadOnly Property CodeElements As CodeElements
 
     Public Sub New(ByVal owner As Project)
-        project = owner
+        CodeElements = Make(Of CodeElements)(owner)
     End Sub
-
-    Public ReadOnly Property CodeElements() As CodeElements
-        Get
-            Return Make(Of CodeElements)(project)
-        End Get
-    End Property
 End Class
 
 ''' <summary>
